@@ -1,7 +1,5 @@
 Option Explicit On
 
-Imports LEDFrameDesigner.Form1
-
 Public Class InterfaceHandler
 
     'declare series that will be used during program execution
@@ -12,13 +10,14 @@ Public Class InterfaceHandler
 
     Const TI_VID As String = "0451"
     Const TUSB3210_Custom_PID As String = "2f00"
-    Private aHidRef As HidConnector
+    Private WithEvents aHidRef As HidConnector
     Private AutoPlayMode As Boolean
     Private RepeatMode As Boolean
     Private bPlaySeries As Boolean
     Private ContinousUSBCheck As Boolean
     Private OutputBufferToUser As String
     Private StartingUP As Boolean
+    Private PrintedFrames As Integer
 #Region "Properties"
     ReadOnly Property Series() As Series
         Get
@@ -482,14 +481,14 @@ Public Class InterfaceHandler
 
     Public Function GetCellTipGS(ByVal row As Integer, ByVal col As Integer) As String
         'return string based on column identified.
-        If col > 0 And row < 3 And row >= 0 Then
+        If col >= 0 And row < 3 And row >= 0 Then
             Return aSeries.ControllerInfo.NumBitsGSperChannel & " bit value, represented by an integer (0 to " & Math.Pow(2, aSeries.ControllerInfo.NumBitsGSperChannel) - 1 & ")"
         End If
 
     End Function
     Public Function GetCellTipDC(ByVal row As Integer, ByVal col As Integer) As String
         'return string based on column identified.
-        If col > 0 And row < 3 And row >= 0 Then
+        If col >= 0 And row < 3 And row >= 0 Then
             Return aSeries.ControllerInfo.NumBitsDCperChannel & " bit value, represented by an integer (0 to " & Math.Pow(2, aSeries.ControllerInfo.NumBitsDCperChannel) - 1 & ")"
         End If
     End Function
@@ -504,6 +503,11 @@ Public Class InterfaceHandler
     Public Function GetRefToHid() As HidConnector
         Return aHidRef
     End Function
+    Private Sub aHidRef_ReportWritten(ByVal Report() As Byte) Handles aHidRef.ReportWritten
+        'the communications viewer lists each report sent, one line each in hex
+        If OutputBufferToUser = "Clear" Then OutputBufferToUser = ""
+        OutputBufferToUser &= BitConverter.ToString(Report).Replace("-", " ") & vbCrLf
+    End Sub
     Public Function UpdateConnectionStatus(ByRef f As Form1)
         aHidRef.VerifyConnection(VID, PID)
         If aHidRef.DeviceIsConnected = True Then
@@ -681,6 +685,12 @@ Public Class InterfaceHandler
             f.gbSeriesViewer.Hide()
 
         End If
+        If ShowOutputView = True Then
+            f.gbOutputViewer.Show()
+        Else
+            f.gbOutputViewer.Hide()
+        End If
+        If OutputBufferToUser = "Clear" Then f.txtOutput.Clear()
 
     End Sub
 
@@ -780,6 +790,7 @@ Public Class InterfaceHandler
             Try
                 mystream = System.IO.File.OpenRead(f.OpenFileDialog1.FileName)
                 aSeries = OpenSeriesFormatter.Deserialize(mystream)
+                aSeries.SaveName = f.OpenFileDialog1.FileName
 
             Catch err As Runtime.Serialization.SerializationException
                 MessageBox.Show("Error Opening File:" & vbCrLf & _
@@ -827,6 +838,47 @@ Public Class InterfaceHandler
         End If
     End Sub
     Sub PrintSeries(ByVal f As Form1)
-
+        PrintedFrames = 0
+        f.PrintDocument1.DocumentName = aSeries.Name
+        f.PrintPreviewDialog1.ShowDialog()
     End Sub
+    ''' <summary>
+    ''' Draws the series name on the first page, then the frames that fit, each as the grids show
+    ''' it; the next page goes on from there. Returns the text drawn.
+    ''' </summary>
+    Function PrintSeriesPage(ByVal e As System.Drawing.Printing.PrintPageEventArgs) As String
+        Dim PageText As String = "", FrameText As String
+        Dim PrintFont As New Font(FontFamily.GenericMonospace, 8)
+        Dim LinesPerPage As Integer = e.MarginBounds.Height \ PrintFont.GetHeight(e.Graphics)
+        If PrintedFrames = 0 Then PageText = "Series: " & aSeries.Name & vbCrLf & vbCrLf
+        Do While PrintedFrames < aSeries.NumFrames
+            FrameText = FramePrintText(aSeries.ReadFrame(PrintedFrames))
+            If PageText <> "" And Split(PageText & FrameText, vbCrLf).Length > LinesPerPage Then Exit Do
+            PageText &= FrameText
+            PrintedFrames += 1
+        Loop
+        e.Graphics.DrawString(PageText, PrintFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
+        e.HasMorePages = PrintedFrames < aSeries.NumFrames
+        If Not e.HasMorePages Then PrintedFrames = 0
+        Return PageText
+    End Function
+    Private Function FramePrintText(ByVal Fr As Frame) As String
+        Dim Titles() As String = {"  Grayscale", "  Dot correction"}
+        Dim Values()() As Int16 = {Fr.GetGrayScaleDataIntValues(), Fr.GetDotCorrectionDataIntValues()}
+        Dim Text As String = Fr.Name & IIf(Fr.Enabled, " (enabled)", " (disabled)") & vbCrLf & "  Channel      "
+        Dim Part, Driver, Channel As Integer
+        For Channel = 15 To 0 Step -1
+            Text &= String.Format("{0,5}", Channel)
+        Next
+        For Part = 0 To 1
+            Text &= vbCrLf & Titles(Part)
+            For Driver = 0 To 2
+                Text &= vbCrLf & "    TLC5940 " & Driver + 1
+                For Channel = 16 * Driver + 15 To 16 * Driver Step -1
+                    Text &= String.Format("{0,5}", Values(Part)(Channel))
+                Next
+            Next
+        Next
+        Return Text & vbCrLf & vbCrLf
+    End Function
 End Class
