@@ -8,6 +8,7 @@ Public Class Form1
     Friend Handler As InterfaceHandler
     Private TableChanging As Boolean
     Private LastPlayedFrame As Integer
+    Private ClosePending As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -46,8 +47,13 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
-        'ends the wait of a running series in UpdateToolbarButtons
-        Handler.SeriesPlay = False
+        'a series run waits in UpdateToolbarButtons: end it, and close once that wait is over, as a
+        'close within the wait would not end the program
+        If Handler.SeriesPlay Then
+            Handler.SeriesPlay = False
+            ClosePending = True
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub MenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click, mnuOpen.Click, mnuSave.Click, mnuCommViewer.Click, mnuClearCommViewer.Click, mnuTenthSec.Click, mnuQuarterSec.Click, mnuHalfSec.Click, mnuOneSec.Click, mnuTwoSec.Click, mnuSelectDevice.Click, mnuUSBCheck.Click, mnuProductionTest.Click
@@ -62,6 +68,7 @@ Public Class Form1
         End If
         Handler.ButtonPressedToolbar(e.Button, Me)
         Handler.UpdateEntireInterface(Me)
+        If ClosePending Then Close()
     End Sub
 
     Private Sub FrameButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNewFrame.Click, cmdDeleteFrame.Click, cmdDuplicateFrame.Click, cmdEnable.Click, cmdBlank.Click, cmdMoveUp.Click, cmdMoveDown.Click
