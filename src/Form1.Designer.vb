@@ -250,7 +250,9 @@ Partial Class Form1
         '
         'PrintPreviewDialog1
         '
+        Me.PrintPreviewDialog1.ClientSize = New System.Drawing.Size(700, 800)
         Me.PrintPreviewDialog1.Document = Me.PrintDocument1
+        Me.PrintPreviewDialog1.Text = "Print Preview"
         '
         'Form1
         '

@@ -36,6 +36,10 @@ Public Class Form1
             Next
         Next
 
+        'Mono's print preview leaves its Print button, the first on its toolbar, to the program
+        For Each PreviewBar As ToolBar In PrintPreviewDialog1.Controls.OfType(Of ToolBar)()
+            AddHandler PreviewBar.ButtonClick, AddressOf PreviewBar_ButtonClick
+        Next
         Handler = New InterfaceHandler("TLC5940")
         Handler.isStartingUP = True
         Handler.CreateHidConnection()
@@ -138,6 +142,13 @@ Public Class Form1
             LastPlayedFrame = Index
             lstSeries.SelectedItems.Clear()
             lstSeries.Items(Index).Selected = True
+        End If
+    End Sub
+
+    Private Sub PreviewBar_ButtonClick(ByVal sender As System.Object, ByVal e As ToolBarButtonClickEventArgs)
+        If e.Button Is sender.Buttons(0) Then
+            PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
+            PrintDocument1.Print()
         End If
     End Sub
 

@@ -844,38 +844,47 @@ Public Class InterfaceHandler
     End Sub
     ''' <summary>
     ''' Draws the series name on the first page, then the frames that fit, each as the grids show
-    ''' it; the next page goes on from there. Returns the text drawn.
+    ''' it; the next page goes on from there. Returns the text drawn, a tab between columns.
     ''' </summary>
     Function PrintSeriesPage(ByVal e As System.Drawing.Printing.PrintPageEventArgs) As String
-        Dim PageText As String = "", FrameText As String
-        Dim PrintFont As New Font(FontFamily.GenericMonospace, 8)
-        Dim LinesPerPage As Integer = e.MarginBounds.Height \ PrintFont.GetHeight(e.Graphics)
+        Dim PageText As String = "", FrameText As String, Line As String, Cell As Integer
+        Dim PrintFont As New Font(FontFamily.GenericMonospace, 7)
+        'in points, which the preview and Mono's printing scale alike; the margins are in hundredths of an inch
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim LineHeight As Single = PrintFont.GetHeight(e.Graphics)
+        Dim Y As Single = e.MarginBounds.Top * 0.72
         If PrintedFrames = 0 Then PageText = "Series: " & aSeries.Name & vbCrLf & vbCrLf
         Do While PrintedFrames < aSeries.NumFrames
             FrameText = FramePrintText(aSeries.ReadFrame(PrintedFrames))
-            If PageText <> "" And Split(PageText & FrameText, vbCrLf).Length > LinesPerPage Then Exit Do
+            If PageText <> "" And Split(PageText & FrameText, vbCrLf).Length * LineHeight > e.MarginBounds.Height * 0.72 Then Exit Do
             PageText &= FrameText
             PrintedFrames += 1
         Loop
-        e.Graphics.DrawString(PageText, PrintFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
+        For Each Line In Split(PageText, vbCrLf)
+            Dim Cells() As String = Split(Line, vbTab)
+            For Cell = 0 To Cells.Length - 1
+                e.Graphics.DrawString(Cells(Cell), PrintFont, Brushes.Black, e.MarginBounds.Left * 0.72 + IIf(Cell = 0, 0, 60 + 26 * Cell), Y)
+            Next
+            Y += LineHeight
+        Next
         e.HasMorePages = PrintedFrames < aSeries.NumFrames
         If Not e.HasMorePages Then PrintedFrames = 0
         Return PageText
     End Function
     Private Function FramePrintText(ByVal Fr As Frame) As String
-        Dim Titles() As String = {"  Grayscale", "  Dot correction"}
+        Dim Titles() As String = {" Grayscale", " Dot correction"}
         Dim Values()() As Int16 = {Fr.GetGrayScaleDataIntValues(), Fr.GetDotCorrectionDataIntValues()}
-        Dim Text As String = Fr.Name & IIf(Fr.Enabled, " (enabled)", " (disabled)") & vbCrLf & "  Channel      "
+        Dim Text As String = Fr.Name & IIf(Fr.Enabled, " (enabled)", " (disabled)") & vbCrLf & " Channel"
         Dim Part, Driver, Channel As Integer
         For Channel = 15 To 0 Step -1
-            Text &= String.Format("{0,5}", Channel)
+            Text &= vbTab & Channel
         Next
         For Part = 0 To 1
             Text &= vbCrLf & Titles(Part)
             For Driver = 0 To 2
-                Text &= vbCrLf & "    TLC5940 " & Driver + 1
+                Text &= vbCrLf & "  TLC5940 " & Driver + 1
                 For Channel = 16 * Driver + 15 To 16 * Driver Step -1
-                    Text &= String.Format("{0,5}", Values(Part)(Channel))
+                    Text &= vbTab & Values(Part)(Channel)
                 Next
             Next
         Next

@@ -89,8 +89,8 @@ Public Class SeriesFileTests
         Assert.StartsWith("Series: NewSeries", Text)
         Assert.Contains("Frame 1 (enabled)", Text)
         Assert.Contains("Frame 2 (disabled)", Text)
-        Assert.Contains("    TLC5940 1 4095    0", Text)
-        Assert.Contains("    TLC5940 3   63   63   63   63   63   63   63   63   63   63   63   63   63   63   63    7", Text)
+        Assert.Contains("  TLC5940 1" & vbTab & "4095" & vbTab & "0" & vbTab, Text)
+        Assert.Contains("  TLC5940 3" & vbTab & String.Join(vbTab, Enumerable.Repeat("63", 15)) & vbTab & "7" & vbCrLf, Text)
     End Sub
 
     <Fact> Public Sub ALongSeriesGoesOnToFurtherPagesAndPrintsAgain()
