@@ -19,14 +19,15 @@ Public Class SeriesRunTests
         Return Reports().Where(Function(Report) Report(0) = &H41 And Report(1) = 0).Select(Function(Report) Report(2) * 16 + Report(3) \ 16).ToArray()
     End Function
 
-    Private Sub AfterMilliseconds(ByVal Interval As Integer, ByVal Action As Action)
+    Private Function AfterMilliseconds(ByVal Interval As Integer, ByVal Action As Action) As Timer
         Dim Ticker As New Timer With {.Interval = Interval}
         AddHandler Ticker.Tick, Sub()
                                     Ticker.Stop()
                                     Action()
                                 End Sub
         Ticker.Start()
-    End Sub
+        Return Ticker
+    End Function
 
     <Fact> Public Sub SpeedMenuChecksOneItemAndSetsTheInterval()
         f.mnuTenthSec.PerformClick()
@@ -38,7 +39,14 @@ Public Class SeriesRunTests
 
     <Fact> Public Sub RunPlaysTheEnabledFramesOnceAndEnds()
         f.mnuTenthSec.PerformClick()
-        ClickToolbar(6)
+        Dim StoppedByTest As Boolean
+        Using Watchdog As Timer = AfterMilliseconds(5000, Sub()
+                                                            StoppedByTest = True
+                                                            ClickToolbar(7)
+                                                        End Sub)
+            ClickToolbar(6)
+        End Using
+        Assert.False(StoppedByTest)
         Assert.Equal({1, 3}, FramesPlayed())
         Assert.False(f.Handler.SeriesPlay)
         Assert.False(f.ToolBar1.Buttons(6).Pushed)
