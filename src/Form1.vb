@@ -53,7 +53,7 @@ Public Class Form1
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         'a series run waits in UpdateToolbarButtons: end it, and close once that wait is over, as a
         'close within the wait would not end the program
-        If Handler.SeriesPlay Then
+        If Handler.SeriesPlay Or ClosePending Then
             Handler.SeriesPlay = False
             ClosePending = True
             e.Cancel = True
@@ -69,10 +69,15 @@ Public Class Form1
         If e.Button.Tag = "playSeries" And Not Handler.SeriesPlay Then
             LastPlayedFrame = -1
             Timer1.Start()
+            'the run waits within this click: let go of the mouse, so that the window takes clicks meanwhile
+            ToolBar1.Capture = False
         End If
         Handler.ButtonPressedToolbar(e.Button, Me)
         Handler.UpdateEntireInterface(Me)
-        If ClosePending Then Close()
+        If ClosePending Then
+            ClosePending = False
+            Close()
+        End If
     End Sub
 
     Private Sub FrameButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNewFrame.Click, cmdDeleteFrame.Click, cmdDuplicateFrame.Click, cmdEnable.Click, cmdBlank.Click, cmdMoveUp.Click, cmdMoveDown.Click
