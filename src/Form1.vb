@@ -88,18 +88,15 @@ Public Class Form1
         Handler.ListItemSelected(lstSeries, Me, GSTable1, GSTable2)
     End Sub
 
-    Private Sub GSTable_ColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs) Handles GSTable1.ColumnChanged, GSTable2.ColumnChanged
-        'the clamping in GSTableChanged sets the row again
+    Private Sub Table_ColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs) Handles GSTable1.ColumnChanged, GSTable2.ColumnChanged, DCTable1.ColumnChanged, DCTable2.ColumnChanged
+        'the clamping in GSTableChanged and DCTableChanged sets the row again
         If TableChanging Then Exit Sub
         TableChanging = True
-        Handler.GSTableChanged(GSTable1, GSTable2, New DataRow() {e.Row})
-        TableChanging = False
-    End Sub
-
-    Private Sub DCTable_ColumnChanged(ByVal sender As Object, ByVal e As DataColumnChangeEventArgs) Handles DCTable1.ColumnChanged, DCTable2.ColumnChanged
-        If TableChanging Then Exit Sub
-        TableChanging = True
-        Handler.DCTableChanged(DCTable1, DCTable2, New DataRow() {e.Row})
+        If sender Is GSTable1 Or sender Is GSTable2 Then
+            Handler.GSTableChanged(GSTable1, GSTable2, New DataRow() {e.Row})
+        Else
+            Handler.DCTableChanged(DCTable1, DCTable2, New DataRow() {e.Row})
+        End If
         TableChanging = False
     End Sub
 
