@@ -782,6 +782,7 @@ Public Class InterfaceHandler
         Dim mystream As System.IO.FileStream
         Dim OpenSeriesFormatter As New System.Runtime.Serialization.Formatters.Soap.SoapFormatter
         OpenSeriesFormatter.FilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
+        OpenSeriesFormatter.Binder = New SeriesFileBinder
         f.OpenFileDialog1.Filter = "LED Frame Designer (*.led) |*.led"
         f.OpenFileDialog1.DefaultExt = "led"
         f.OpenFileDialog1.Title = "Open Series..."

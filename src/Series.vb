@@ -86,7 +86,7 @@
     Public Sub DeleteFrame(ByVal index As Integer)
 
         'Remove frame object from collection
-        If (index > -1) And (index <= aFrames.Count) Then
+        If (index > -1) And (index < aFrames.Count) Then
             aFrames.RemoveAt(index)
         End If
 
@@ -152,14 +152,14 @@
     End Sub
     Public Sub SetCurrentFrame(ByVal index As Integer)
         'Set the current frame Selected
-        If index > -1 And index <= aFrames.Count Then
+        If index > -1 And index < aFrames.Count Then
             aSelectedFrame = index
         End If
     End Sub
     Public Sub RenameFrame(ByVal index As Integer, ByVal NewName As String)
         'Rename the selected frame object
 
-        If (index > -1) And (index <= aFrames.Count) Then
+        If (index > -1) And (index < aFrames.Count) Then
             aFrames(index).Name = NewName
         End If
 

@@ -74,6 +74,18 @@ Public Class SeriesFileTests
         Assert.Equal(2, f.Handler.Series.NumFrames)
     End Sub
 
+    <Fact> Public Sub AFileOfOtherObjectsIsRefusedBeforeAnyIsBuilt()
+        Using Stream As IO.FileStream = IO.File.Create(SeriesFile)
+            Call New Runtime.Serialization.Formatters.Soap.SoapFormatter().Serialize(Stream, New NotASeries)
+        End Using
+        f.OpenFileDialog1.FileName = SeriesFile
+        Dim Titles As List(Of String) = ClickInDialog("OK")
+        ClickInDialog("Open")
+        ClickToolbar(1)
+        Assert.Equal({"Open Series...", "Error"}, Titles)
+        Assert.False(NotASeries.Built)
+    End Sub
+
     <Fact> Public Sub PrintedPagesHoldEachFrameWithItsValues()
         f.GSTable1.Rows(0)(0) = 4095
         f.cmdNewFrame.PerformClick()
@@ -111,5 +123,13 @@ Public Class SeriesFileTests
                 Assert.Single(Split(Text, "Frame " & Index & " (").Skip(1))
             Next
         Next
+    End Sub
+End Class
+
+<Serializable()> Public Class NotASeries
+    Public Shared Built As Boolean
+
+    <Runtime.Serialization.OnDeserializing()> Private Sub Building(ByVal Context As Runtime.Serialization.StreamingContext)
+        Built = True
     End Sub
 End Class
