@@ -194,19 +194,17 @@
     ''' 1. CurrentFrame itself is not changed.
     ''' </summary>
     Public Function NextEnabledFrameIndex() As Integer
-        Dim TriggerButtonPressCnt, CurrentEnabledFrameRef As Integer
+        Dim Index, CurrentEnabledFrameRef As Integer
         Dim FrameNumCollec As New Collection
-        Dim FrameNumZ, CandidateEnabledFrameRef As Object
+        Dim CandidateEnabledFrameRef As Object
 
         'Check current frame
         CurrentEnabledFrameRef = CurrentFrame
 
         'Search for enabled frame(s)
-        For TriggerButtonPressCnt = 0 To (aFrames.Count - 1)
-            If aFrames(TriggerButtonPressCnt).Enabled = True Then
-                FrameNumZ = New Object
-                FrameNumZ = TriggerButtonPressCnt
-                FrameNumCollec.Add(FrameNumZ)
+        For Index = 0 To (aFrames.Count - 1)
+            If aFrames(Index).Enabled = True Then
+                FrameNumCollec.Add(Index)
             End If
         Next
 
@@ -215,8 +213,8 @@
         End If
 
         ' Collection is 1-based and holds the indices in ascending order from the loop above.
-        For TriggerButtonPressCnt = 1 To FrameNumCollec.Count
-            CandidateEnabledFrameRef = FrameNumCollec.Item(TriggerButtonPressCnt)
+        For Index = 1 To FrameNumCollec.Count
+            CandidateEnabledFrameRef = FrameNumCollec.Item(Index)
             If CInt(CandidateEnabledFrameRef) > CurrentEnabledFrameRef Then
                 'The assumption is taken that the assignment is nice and linear from lowest to highest with the collection
                 Return CInt(CandidateEnabledFrameRef)
