@@ -87,17 +87,17 @@ Public Class InterfaceHandler
 
 #Region "Invoke Class methods"
     Sub CreateNewSeries(ByRef f As Form1)
-        Dim ExampleItem As System.Windows.Forms.ListViewItem
+        Dim NewItem As System.Windows.Forms.ListViewItem
         'Called when making whole new series (from toolbar) or when enter a frame while playing
         aSeries = New Series("NewSeries", aSeries.ControllerInfo.Type)
 
         aSeries.AddFrame()
-        OutputBufferToUser = New String("Clear")
+        OutputBufferToUser = "Clear"
         f.lstSeries.Clear()
-        ExampleItem = New ListViewItem
-        ExampleItem.ImageIndex = 0
-        ExampleItem.Text = aSeries.ReadFrame(0).Name
-        f.lstSeries.Items.Add(ExampleItem)
+        NewItem = New ListViewItem
+        NewItem.ImageIndex = 0
+        NewItem.Text = aSeries.ReadFrame(0).Name
+        f.lstSeries.Items.Add(NewItem)
         aSeries.SetCurrentFrame(0)
         f.lstSeries.Items.Item(0).Selected = True
 
@@ -159,17 +159,17 @@ Public Class InterfaceHandler
 #Region "Evaluate Events"
 
     Public Sub ButtonPressed(ByRef b As Button, ByRef f As Form1)
-        Dim ExampleItem As ListViewItem, NewFrame As Frame
+        Dim NewItem As ListViewItem, NewFrame As Frame
         Select Case b.Name
             Case "cmdNewFrame"
                 'add a new frame to end of frame list
-                ExampleItem = New ListViewItem
+                NewItem = New ListViewItem
                 aSeries.AddFrame()
                 aSeries.SetCurrentFrame(aSeries.NumFrames - 1)
 
-                ExampleItem.ImageIndex = 0 'this command will always add an enabled frame (no need to check)
-                ExampleItem.Text = aSeries.ReadFrame(aSeries.NumFrames - 1).Name
-                f.lstSeries.Items.Add(ExampleItem)
+                NewItem.ImageIndex = 0 'this command will always add an enabled frame (no need to check)
+                NewItem.Text = aSeries.ReadFrame(aSeries.NumFrames - 1).Name
+                f.lstSeries.Items.Add(NewItem)
                 f.lstSeries.Items.Item(aSeries.NumFrames - 1).Selected = True
             Case "cmdDeleteFrame"
                 'delete a frame from the list
