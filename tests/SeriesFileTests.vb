@@ -1,4 +1,4 @@
-''' <summary>Jobs 12 to 15: new, save, open and print a series.</summary>
+''' <summary>New, save, open and print a series.</summary>
 Public Class SeriesFileTests
     Inherits FormTest
 

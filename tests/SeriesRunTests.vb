@@ -1,4 +1,4 @@
-''' <summary>Jobs 17 and 18: playing a series on Timer1 at the chosen speed.</summary>
+''' <summary>Playing a series on Timer1 at the chosen speed.</summary>
 Public Class SeriesRunTests
     Inherits FormTest
 

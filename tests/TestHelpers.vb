@@ -2,7 +2,7 @@
 
 ''' <summary>
 ''' Opens the main window as the program does, with the board at a file of the test's own (see
-''' HidConnector), and answers the dialogs that the jobs open.
+''' HidConnector), and answers the dialogs that the tests open.
 ''' </summary>
 Public MustInherit Class FormTest
     Implements IDisposable

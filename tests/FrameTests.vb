@@ -1,5 +1,5 @@
-''' <summary>Jobs 1 to 11: the window, the frame buttons, the list and the grids.</summary>
-Public Class FrameJobsTests
+''' <summary>The window, the frame buttons, the list and the grids.</summary>
+Public Class FrameTests
     Inherits FormTest
 
     Public Sub New()

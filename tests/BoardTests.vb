@@ -1,5 +1,5 @@
-''' <summary>Jobs 16 and 19 to 22: what reaches the board, the USB link, the communications viewer and the production test.</summary>
-Public Class BoardJobsTests
+''' <summary>What reaches the board, the USB link, the communications viewer and the production test.</summary>
+Public Class BoardTests
     Inherits FormTest
 
     Private Sub ClearBoard()
